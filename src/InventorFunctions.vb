@@ -53,10 +53,9 @@ Public Class InventorFunctions
             Dim oTransAddIns As Object
             oTransAddIns = oInvApp.ApplicationAddIns
 
-            Dim ii As Integer = 1
             ' The add-in collection is 1-based. The first add-in matching both type and
             ' description ends the search.
-            For ii = 1 To oTransAddIns.Count
+            For ii As Integer = 1 To oTransAddIns.Count
                 If (oTransAddIns(ii).AddInType = 1795) Then
                     ' Check description
                     If (oTransAddIns(ii).Description = "Autodesk Internal DWF Translator") Then
